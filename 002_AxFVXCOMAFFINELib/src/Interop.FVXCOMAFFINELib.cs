@@ -4,6 +4,7 @@ namespace AxFVXCOMAFFINELib
     using System.ComponentModel;
     using System.Runtime.InteropServices;
     using System.Windows.Forms;
+    using AxHost = Stubs.AxHost;
 
 
     /// <summary>
