@@ -64,25 +64,21 @@ Public Class VideoJobTests
 
     <Fact>
     Public Sub VideoConfigurationDialogHandsBackThePathOnOkOnly()
-        Using dlg As New frmSelectVideoConfFile
-            Dim result As DialogResult
-            Answering(Sub() result = dlg.ShowDialog(),
-                      Sub(f)
-                          dlg.txtPath.Text = "/tmp/board.vcnf"
-                          dlg.btnOK.PerformClick()
-                      End Sub)
-            Assert.Equal(DialogResult.OK, result)
-            Assert.Equal("/tmp/board.vcnf", dlg.strVideoConfFilePath)
-        End Using
-        Using dlg As New frmSelectVideoConfFile
-            Dim result As DialogResult
-            Answering(Sub() result = dlg.ShowDialog(),
-                      Sub(f)
-                          dlg.txtPath.Text = "/tmp/board.vcnf"
-                          dlg.btnCancel.PerformClick()
-                      End Sub)
-            Assert.Equal(DialogResult.Cancel, result)
-            Assert.Null(dlg.strVideoConfFilePath)
-        End Using
+        Assert.Equal("/tmp/board.vcnf", Choose(Function(dlg) dlg.btnOK, DialogResult.OK))
+        Assert.Null(Choose(Function(dlg) dlg.btnCancel, DialogResult.Cancel))
     End Sub
+
+    ' Types a path into the dialog, presses the button, and gives back the path it hands back.
+    Private Shared Function Choose(ByVal button As Func(Of frmSelectVideoConfFile, Button), ByVal expected As DialogResult) As String
+        Using dlg As New frmSelectVideoConfFile
+            Dim result As DialogResult
+            Answering(Sub() result = dlg.ShowDialog(),
+                      Sub(f)
+                          dlg.txtPath.Text = "/tmp/board.vcnf"
+                          button(dlg).PerformClick()
+                      End Sub)
+            Assert.Equal(expected, result)
+            Return dlg.strVideoConfFilePath
+        End Using
+    End Function
 End Class
