@@ -67,11 +67,7 @@ namespace AxFVXCOMVIDEOLib
         public void ChangeImageSize(object pIFvxImage)
         {
             this.CheckOpened();
-            var image = (FvxImage)pIFvxImage;
-            if (image.ImageWidth != this.width || image.ImageHeight != this.height || image.BitPerPixel != 8 || image.ImageType != FVXIMAGE_IMAGE_TYPE.FVXIMAGE_GRAY)
-            {
-                image.Reshape(this.width, this.height, 8, FVXIMAGE_IMAGE_TYPE.FVXIMAGE_GRAY);
-            }
+            ((FvxImage)pIFvxImage).MakeShape(this.width, this.height, 8, FVXIMAGE_IMAGE_TYPE.FVXIMAGE_GRAY);
         }
 
         // Fills the image with the bitmap, in gray, cut or padded with black to the configured size.

@@ -107,10 +107,7 @@ namespace FVXCOMAFFINELib
             {
                 throw this.error.Fail(ErrParameter, "the inspect area is not inside the image");
             }
-            if (dst.BitPerPixel != src.BitPerPixel || dst.ImageType != src.ImageType)
-            {
-                dst.Reshape(dst.ImageWidth, dst.ImageHeight, src.BitPerPixel, src.ImageType);
-            }
+            dst.MakeShape(dst.ImageWidth, dst.ImageHeight, src.BitPerPixel, src.ImageType);
             this.Map(src, dst, area, false, (x, y) => new Point(
                 area.X + x * area.Width / dst.ImageWidth,
                 area.Y + y * area.Height / dst.ImageHeight));

@@ -51,13 +51,18 @@ namespace FVXCOMIMAGELib
             this.Pixels = new byte[this.Stride * this.height];
         }
 
-        // Makes this image the shape of another one, blank, unless it has that shape already.
+        // Gives this image that shape, blank, unless it has that shape already.
+        public void MakeShape(int newWidth, int newHeight, int newBits, FVXIMAGE_IMAGE_TYPE newType)
+        {
+            if (this.width != newWidth || this.height != newHeight || this.bits != newBits || this.type != newType)
+            {
+                this.Reshape(newWidth, newHeight, newBits, newType);
+            }
+        }
+
         public void MakeLike(FvxImage other)
         {
-            if (this.width != other.width || this.height != other.height || this.bits != other.bits || this.type != other.type)
-            {
-                this.Reshape(other.width, other.height, other.bits, other.type);
-            }
+            this.MakeShape(other.width, other.height, other.bits, other.type);
         }
 
         public void CopyTo(FvxImage dst)
