@@ -125,9 +125,9 @@ Public Class frmMain
         OpenFileDialog1.InitialDirectory = m_strDirectory   '　起動時のディレクトリをオープンダイアログに設定
         OpenFileDialog1.Filter = "bitmap file(*.bmp)|*.bmp" '　bitmap形式のファイルを読み込む
         OpenFileDialog1.DefaultExt = "*.bmp"                '　デフォルトの拡張子をbmpとする
-        OpenFileDialog1.ShowDialog()                        '　ダイアログを開き、ファイルパスを選択
-        ' Loading happens only when a file name is set. A failed load exits before anything is
-        ' drawn.
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub '　ダイアログを開き、ファイルパスを選択
+        ' Loading happens only when OK was pressed and a file name is set. A failed load exits
+        ' before anything is drawn.
         If OpenFileDialog1.FileName.Length > 0 Then         '　ファイルパスが設定されているか確認
             AxFvxFileAccess1.FilePath = OpenFileDialog1.FileName    '　ファイルパスをファイルアクセスオブジェクトに設定する
             Try
@@ -166,7 +166,7 @@ Public Class frmMain
         SaveFileDialog1.InitialDirectory = m_strDirectory
         SaveFileDialog1.Filter = "bitmap file(*.bmp)|*.bmp"
         SaveFileDialog1.DefaultExt = "*.bmp"
-        SaveFileDialog1.ShowDialog()                            '　ダイアログを開き、ファイルパスを選択
+        If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub '　ダイアログを開き、ファイルパスを選択
         If SaveFileDialog1.FileName.Length > 0 Then             '　ファイルパスが設定されているか確認
             AxFvxFileAccess1.FilePath = SaveFileDialog1.FileName    '　ファイルパスをファイルアクセスオブジェクトに設定する
             Try

@@ -10,6 +10,9 @@ Public Class ImageJobTests
         Dim frm As New frmMain
         Click(frm.btnLoadImage, Choosing(path))
         AssertPixels(Buffer(frm.AxFvxImage1), 300, 200, Function(x, y) (x + 2 * y) Mod 256)
+        Click(frm.btnEnlarge)
+        Click(frm.btnLoadImage, Cancelling())
+        AssertPixels(Buffer(frm.AxFvxImage1), 300, 200, Function(x, y) (x \ 2 + 2 * (y \ 2)) Mod 256)
     End Sub
 
     <Fact>
@@ -37,7 +40,8 @@ Public Class ImageJobTests
     <Fact>
     Public Sub SaveWritesTheShownImage()
         Dim path As String = TempPath("saved.bmp")
-        Click(PatternForm().btnSaveImage, Choosing(path))
+        Dim shown As frmMain = PatternForm()
+        Click(shown.btnSaveImage, Choosing(path))
         Using bitmap As New Bitmap(path)
             Assert.Equal(New Size(512, 480), bitmap.Size)
             For y As Integer = 0 To 479 Step 7
@@ -46,6 +50,8 @@ Public Class ImageJobTests
                 Next
             Next
         End Using
+        Click(shown.btnEnlarge)
+        Click(shown.btnSaveImage, Cancelling())
         Dim frm As New frmMain
         Click(frm.btnLoadImage, Choosing(path))
         AssertPixels(Buffer(frm.AxFvxImage1), 512, 480, AddressOf Pattern)
