@@ -57,6 +57,9 @@ Public Class frmMain
                     & vbCrLf & "画像ファイルのみの利用になります。", MsgBoxStyle.Exclamation, "エラー")
                     Exit Sub
                 End Try
+                ' The flag is set as soon as the device is open, so that FormClosed closes it even
+                ' when the first grab below fails.
+                m_blnVideoOpened = True                             '　ビデオオープンフラグを設定
                 ' The board is opened before this wait, and the buffer is sized and grabbed after
                 ' it. Keep the three steps in this order.
                 Threading.Thread.Sleep(350)
@@ -72,9 +75,6 @@ Public Class frmMain
                     & vbCrLf & "画像ファイルのみの利用になります。", MsgBoxStyle.Exclamation, "エラー")
                     Exit Sub
                 End Try
-                ' The flag is set only after both the open and the first grab succeed. FormClosed
-                ' closes the device only when the flag is True.
-                m_blnVideoOpened = True                             '　ビデオオープンフラグを設定
                 btnGrab.Enabled = True                              '　取込ボタンを有効化
             End If
             ' This also runs when no video configuration was chosen, and then it draws AxFvxImage1
