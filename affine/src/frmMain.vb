@@ -16,7 +16,7 @@ Public Class frmMain
     ' Feature      : フォームロード時の処理　ユーティリティライセンスチェック/ディスプレイの作成/
     '              : 画像ファイルまたはビデオから画像読込
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -89,7 +89,7 @@ Public Class frmMain
     ' Function     : Private Sub btnGrab_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGrab.Click
     ' Feature      : ビデオからから画像を取込み表示する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnGrab_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGrab.Click
@@ -116,7 +116,7 @@ Public Class frmMain
     ' Function     : Private Sub btnLoadImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadImage.Click
     ' Feature      : 画像ファイルから画像を読込み表示する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnLoadImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadImage.Click
@@ -156,7 +156,7 @@ Public Class frmMain
     ' Function     : Private Sub btnSaveImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveImage.Click
     ' Feature      : 画像ファイルに保存する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnSaveImage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveImage.Click
@@ -184,7 +184,7 @@ Public Class frmMain
     ' Function     : Private Sub btnEnlarge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnlarge.Click
     ' Feature      : 画像を2倍に拡大する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnEnlarge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnlarge.Click
@@ -207,7 +207,7 @@ Public Class frmMain
     ' Function     : Private Sub btnReduction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReduction.Click
     ' Feature      : 画像を1/2に縮小する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnReduction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReduction.Click
@@ -246,7 +246,7 @@ Public Class frmMain
     ' Function     : Private Sub btnAreaEnlarge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAreaEnlarge.Click
     ' Feature      :領域を指定して拡大
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnAreaEnlarge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAreaEnlarge.Click
@@ -304,7 +304,7 @@ Public Class frmMain
     ' Function     : Private Sub btnShift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShift.Click
     ' Feature      : 画像を平行移動する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnShift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShift.Click
@@ -339,7 +339,7 @@ Public Class frmMain
     ' Function     : Private Sub btnRotate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRotate.Click
     ' Feature      : 画像を回転する
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnRotate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRotate.Click
@@ -368,7 +368,7 @@ Public Class frmMain
     ' Function     : Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
     ' Feature      : 「フォームが閉じられた」イベントの処理
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -381,7 +381,7 @@ Public Class frmMain
     ' Function     : Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
     ' Feature      : 「フォームサイズ変更時」イベントの処理
     ' Declaration  : Argument sender As System.Object : コントロールオブジェクト
-    '              : ArgumentPerformanceCounter e As System.EventArgs : イベントオブジェクト
+    '              : Argument e As System.EventArgs : イベントオブジェクト
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
