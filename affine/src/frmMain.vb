@@ -343,21 +343,21 @@ Public Class frmMain
     ' Return Value :
     '-----------------------------------------------------------------------
     Private Sub btnRotate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRotate.Click
-        Dim tmp As Double                           '　回転角を0.0〜360.0の範囲で指定する
+        Dim dblAngle As Double                      '　回転角を0.0〜360.0の範囲で指定する
         Dim FvPoint As New FVDATASLib.FvPoint       '　回転中心座標
-        Dim win As String                           '　入力されたパラメータが数値か判断するため
+        Dim strAngle As String                      '　入力されたパラメータが数値か判断するため
 
         ' The rotation centre is the image centre, for example (256, 240) for 512 x 480.
         FvPoint.x = AxFvxImage1.ImageWidth / 2      '　回転中心座標の x 座標
         FvPoint.y = AxFvxImage1.ImageHeight / 2     '　回転中心座標の y 座標
-        win = InputBox("回転角を指定してください(0.0～360.0)")   '　回転角を指定するダイアログを開く
+        strAngle = InputBox("回転角を指定してください(0.0～360.0)")   '　回転角を指定するダイアログを開く
         ' Cancel and non-numeric input fail here the same way. Both 0 and 360 are accepted.
-        If Double.TryParse(win, tmp) = 0 Or tmp < 0 Or tmp > 360 Then   '　パラメータが数値かを判断する
+        If Double.TryParse(strAngle, dblAngle) = 0 Or dblAngle < 0 Or dblAngle > 360 Then   '　パラメータが数値かを判断する
             MsgBox("回転角は0.0～360.0の範囲で設定してください", MsgBoxStyle.Exclamation, "エラー")
             Exit Sub
         End If
         '　回転する
-        AxFvxAffine1.Rotation(AxFvxImage1.GetOcx(), AxFvxImage2.GetOcx(), tmp, FvPoint)
+        AxFvxAffine1.Rotation(AxFvxImage1.GetOcx(), AxFvxImage2.GetOcx(), dblAngle, FvPoint)
         'コピーする
         AxFvxImage2.CopyTo(AxFvxImage1.GetOcx())
         '表示する
