@@ -37,11 +37,9 @@ namespace FVXCOMAFFINELib
         private void Init()
         {
             IConnectionPoint ppCP = null;
-            Guid riid = new Guid(new byte[] { 
-                0xcf, 180, 0xc3, 0xaf, 0x1f, 0x76, 0xd5, 0x11, 0x8e, 0x38, 0, 2, 0x44, 4, 120, 0x7b
-             });
+            Guid riid = typeof(_IFvxAffineEvents).GUID;
             this.m_ConnectionPointContainer.FindConnectionPoint(ref riid, out ppCP);
-            this.m_ConnectionPoint = (IConnectionPoint) ppCP;
+            this.m_ConnectionPoint = ppCP;
             this.m_aEventSinkHelpers = new ArrayList();
         }
     }
@@ -66,7 +64,7 @@ namespace FVXCOMAFFINELib
         }
     }
 
-    [ComImport, Guid("AFC3B4CF-761F-11D5-8E38-00024404787B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType((short) 0x1000)]
+    [ComImport, Guid("AFC3B4CF-761F-11D5-8E38-00024404787B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface _IFvxAffineEvents
     {
     }
@@ -83,7 +81,7 @@ namespace FVXCOMAFFINELib
         AFFINE_WHOLE = 2
     }
 
-    [ComImport, Guid("AFC3B4CD-761F-11D5-8E38-00024404787B"), TypeLibType((short) 0x1040)]
+    [ComImport, Guid("AFC3B4CD-761F-11D5-8E38-00024404787B"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IFvxAffine
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(1)]
@@ -113,7 +111,7 @@ namespace FVXCOMAFFINELib
         void Shift([In, MarshalAs(UnmanagedType.IUnknown)] object pIFvxSrcImage, [In, MarshalAs(UnmanagedType.IUnknown)] object pIFvxDstImage, [In, MarshalAs(UnmanagedType.IUnknown)] object pIMovement);
     }
 
-    [ComImport, Guid("FF80C321-F538-11D5-8E38-00024404787B"), TypeLibType((short) 0x1040)]
+    [ComImport, Guid("FF80C321-F538-11D5-8E38-00024404787B"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IFvxAffine2 : IFvxAffine
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(1)]
@@ -147,7 +145,7 @@ namespace FVXCOMAFFINELib
         void MagnificationEx([In, MarshalAs(UnmanagedType.IUnknown)] object pIFvxSrcImage, [In, MarshalAs(UnmanagedType.IUnknown)] object pIFvxDstImage);
     }
 
-    [ComImport, Guid("432D8C7C-D9A2-4A6C-8E2F-94B9709C7AA3"), TypeLibType((short) 0x1040)]
+    [ComImport, Guid("432D8C7C-D9A2-4A6C-8E2F-94B9709C7AA3"), TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
     public interface IFvxAffine3 : IFvxAffine2
     {
         [MethodImpl(MethodImplOptions.InternalCall), DispId(1)]
